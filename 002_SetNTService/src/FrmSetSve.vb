@@ -6,7 +6,7 @@ Imports System.Security.AccessControl
 Imports System.Security.Principal
 
 Public Class FrmSetSve
-    Private xml As CSysXML
+    Private xml As New CSysXML(Application.StartupPath & "\SystemRS.xml")
     Private mainFormName As String = "EvtaLinMain"
     Private AutoRunRegName As String = "EvtaLin_Svc"
     Private exeFileName As String = "EvtaLin.exe"
