@@ -2,6 +2,11 @@ Namespace My
 
     Partial Friend Class MyApplication
 
+        <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.EvtaLin.EvtaLinMain
+        End Sub
+
     End Class
 
 End Namespace
