@@ -597,7 +597,7 @@ LabErr:
         If Action = "E" Then
             Randomize()
             Range = 255
-            offset = ((Rnd() * 10000) Mod Range) + 1
+            offset = Int((Rnd() * 10000) Mod Range) + 1
             dest = Hex(offset)
             If Len(dest) = 1 Then dest = "0" & dest
             For SrcPos = 1 To Len(Src)

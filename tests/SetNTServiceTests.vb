@@ -1,0 +1,144 @@
+Imports System.IO
+Imports SetNTService
+
+Public Class SetNTServiceTests
+
+    ''' <summary>
+    ''' Shows FrmSetSve and answers its password dialog with each of passwords in turn, returning
+    ''' the prompts the dialog showed.
+    ''' </summary>
+    Private Shared Function OpenSetSve(frm As FrmSetSve, ParamArray passwords As String()) As List(Of String)
+        Dim prompts As New List(Of String)
+        MessagesOf(Sub() frm.Show(), other:=
+            Sub(f)
+                Dim dlg = CType(f, FrmDlg)
+                prompts.Add(dlg.MsgTxt.Text)
+                If prompts.Count > passwords.Length Then
+                    dlg.Cancel.PerformClick()
+                Else
+                    dlg.InputText.Text = passwords(prompts.Count - 1)
+                    dlg.OK.PerformClick()
+                End If
+            End Sub)
+        Return prompts
+    End Function
+
+    <Fact>
+    Public Sub PasswordGateOpensOnAdminOnly()
+        Dim frm As New FrmSetSve
+        Assert.Equal({"请输入密码：", "密码不正确！"}, OpenSetSve(frm, "wrong", "admin"))
+        Assert.True(frm.Visible)
+        Assert.Equal("MstxNetService", frm.SvcNameTxt.Text)
+        Assert.Equal("EvtaLin_Svc", frm.regNameTxt.Text)
+        Assert.Equal(Application.StartupPath & "\EvtaLin.exe", frm.cAutoRunExePathTxt.Text)
+        Assert.StartsWith("本机IP:", frm.lb_LocalIP.Text)
+        frm.Close()
+
+        frm = New FrmSetSve
+        Assert.Equal({"请输入密码：", "密码不正确！"}, OpenSetSve(frm, "wrong"))
+        Assert.True(frm.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub AutoStartIsSetCheckedAndRemovedInTheRegistry()
+        Dim frm As New FrmSetSve
+        OpenSetSve(frm, "admin")
+        Dim click = Function(button As Button) MessagesOf(Sub() button.PerformClick()).Single()
+        Dim exe As String = Path.Combine(Application.StartupPath, "EvtaLin.exe")
+        frm.regNameTxt.Text = Unique("EvtaLin_Test")
+        frm.cAutoRunExePathTxt.Text = ""
+        Assert.Equal("请输入自启动程序的全路径名称,自启程序不能是NT服务程序。", click(frm.SetAutoStartBtn))
+        frm.cAutoRunExePathTxt.Text = Path.Combine(Application.StartupPath, "Mstx_Service_CS.exe")
+        Assert.Equal("请输入自启动程序的全路径名称,自启程序不能是NT服务程序。", click(frm.SetAutoStartBtn))
+
+        frm.cAutoRunExePathTxt.Text = exe
+        Assert.Equal("成功设置。当前设置：" & exe, click(frm.SetAutoStartBtn))
+        Assert.Equal("已设置，当前设置为：" & exe, click(frm.ChkRegtBtn))
+        Assert.Equal("True", New CSysXML(Path.Combine(Application.StartupPath, "SystemRS.xml")).GetElement("Reg", "xpath"))
+        Assert.Equal("成功删除。当前设置：", click(frm.RemoveAutoStartBtn))
+        Assert.Equal("当前设置为空。", click(frm.ChkRegtBtn))
+        frm.regNameTxt.Text = ""
+        Assert.Equal("请输入自启动程序设置名称", click(frm.RemoveAutoStartBtn))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProcessListHoldsThisProcess()
+        Dim frm As New FrmProc(True)
+        frm.Show()
+        Dim id As String = Process.GetCurrentProcess().Id.ToString()
+        Assert.Contains(frm.ListView1.Items.Cast(Of ListViewItem)(), Function(item) item.Text = id)
+        Assert.Equal("Rmc进程未运行", frm.Label1.Text)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub XmlSettingsFileIsMadeReadAndSaved()
+        Dim file As String = Path.Combine(Application.StartupPath, "CSysXMLTest.xml")
+        IO.File.Delete(file)
+        Dim xml As New CSysXML(file)
+        Assert.True(IO.File.Exists(file))
+        Assert.Equal("192.168.1.101", xml.GetElement("IS", "num"))
+        Assert.Equal("", xml.GetElement("Reg", "xpath"))
+        Assert.True(xml.SaveElement("Reg", "xpath", "True"))
+        Assert.Equal("True", New CSysXML(file).GetElement("Reg", "xpath"))
+        Assert.Equal("True", New CSysXML(file).GetElement("RunVS", "xhide"))
+        Assert.Equal("Get Xml Error.", xml.GetElement("Missing", "num"))
+        Assert.False(xml.SaveElement("IS", "missing", "1"))
+    End Sub
+
+    <Fact>
+    Public Sub ServerAddressComesBackFromItsEncryption()
+        Dim frm As New FrmSetSve
+        For i As Integer = 1 To 3000
+            Dim hidden As String = frm.CryptED("E", "update.example:8080")
+            Assert.DoesNotContain("update", hidden)
+            Assert.Equal("update.example:8080", frm.CryptED("D", hidden))
+            Randomize(i)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub UpdateIsCheckedAndDownloaded()
+        Dim frm As New FrmSetSve
+        OpenSetSve(frm, "admin")
+        Dim saved As String = Path.Combine(Application.StartupPath, "UpdateFiles.zip")
+        IO.File.Delete(saved)
+        Dim messages = MessagesOf(Sub() frm.ChkUpdate.PerformClick(), DialogResult.Yes)
+        Assert.Equal("有更新，现在下载更新吗？", messages(0))
+        Assert.StartsWith("文件下载完成！保存路径: " & Application.StartupPath & "\UpdateFiles.zip;ver=2.1.0", messages(1))
+        Assert.Equal("文件下载完成！", frm.txt_MsgOrProgress.Text)
+        Assert.Equal(IO.File.ReadAllBytes(Path.Combine(RepoRoot(), "stubs", "WebApi", "download", "SmartMonitor", "ClientWin", "EvtaLin-Upt.zip")), IO.File.ReadAllBytes(saved))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UserInfoIsCheckedInOrderSavedAndTested()
+        Dim http As New StackHttpClient("update.example")
+        Dim other As String = Unique("other")
+        Dim otherMobile As String = Unique("134")
+        http.CheckUserRegisterByPOST(other, otherMobile, "pw", other & "@example.com")
+        Dim name As String = Unique("user")
+        Dim cID As String = http.CheckUserRegisterByPOST(name, Unique("133"), "old", name & "@example.com").Split("-"c)(1)
+
+        Assert.Equal("用户ID不存在，如果不知道请联系管理员。请重新输入！", http.SaveUserInfo_ToSvr("0", name, "pw", "1", "e"))
+        Assert.Equal("用户名称已存在，请更换用户名！", http.SaveUserInfo_ToSvr(cID, other, "pw", otherMobile, other & "@example.com"))
+        Assert.Equal("电话号码已存在，请重新输入！", http.SaveUserInfo_ToSvr(cID, name, "pw", otherMobile, other & "@example.com"))
+        Assert.Equal("电子邮箱已经已存在，请重新输入！", http.SaveUserInfo_ToSvr(cID, name, "pw", Unique("132"), other & "@example.com"))
+
+        Dim frm As New FrmSetSve
+        OpenSetSve(frm, "admin")
+        frm.txt_UserID.Text = cID
+        frm.txt_UserName.Text = name
+        frm.txt_UserPwd.Text = "new pw&1"
+        frm.txt_UserMail.Text = name & "@example.com"
+        frm.txt_UserMobile.Text = Unique("131")
+        Assert.Equal({"用户登录验证失败，请检查输入信息是否正确。"}, MessagesOf(Sub() frm.btn_CheckLogon.PerformClick()))
+        MessagesOf(Sub() frm.btn_SaveUserInfo.PerformClick())
+        Assert.Equal({"用户登录验证成功！"}, MessagesOf(Sub() frm.btn_CheckLogon.PerformClick()))
+        frm.txt_UserName.Text = other
+        Assert.Equal({"保存结果：失败！用户名称已存在，请更换用户名！"}, MessagesOf(Sub() frm.btn_SaveUserInfo.PerformClick()))
+        frm.Close()
+    End Sub
+
+End Class
