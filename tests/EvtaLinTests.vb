@@ -113,7 +113,8 @@ Public Class EvtaLinTests
             End While
             Assert.Equal(expected, sent)
         End Using
-        client.turnOff()
+        ' The server has closed the connection; turnOff must still end the receive thread.
+        Assert.True(Task.Run(Sub() client.turnOff()).Wait(5000), "turnOff did not return")
         listener.Stop()
         Assert.Equal({"ok"}, events)
 

@@ -35,7 +35,9 @@ Public Class SocketTcpClient
             If clientScoket.Connected Then
                 ' data(1024) holds 1025 bytes, so a longer message arrives over several events.
                 Dim data(1024) As Byte
-                Dim length As Integer = clientScoket.Receive(data)
+                ' length stays 0 when Receive throws on a closed socket.
+                Dim length As Integer = 0
+                length = clientScoket.Receive(data)
                 If length > 0 Then
                     ' Only the received bytes are copied. For example, a length of 10 gives a
                     ' 10-byte array.
@@ -43,8 +45,13 @@ Public Class SocketTcpClient
                     Buffer.BlockCopy(data, 0, dv, 0, length)
                     RaiseEvent TcpSvrDataComing(dv)
                     Dim msg = Encoding.UTF8.GetString(data)
+                Else
+                    ' The server closed the connection, or turnOff closed the socket: the thread
+                    ' ends, so turnOff's Join returns.
+                    Exit While
                 End If
-
+            Else
+                Exit While
             End If
         End While
     End Sub
