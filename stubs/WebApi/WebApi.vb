@@ -10,7 +10,6 @@ Imports System.Text.Json.Nodes
 Imports Microsoft.AspNetCore.Builder
 Imports Microsoft.AspNetCore.Hosting
 Imports Microsoft.AspNetCore.Http
-Imports Microsoft.Extensions.Primitives
 
 Module WebApi
 
@@ -68,7 +67,7 @@ Module WebApi
             Case "/register_xhr"
                 Dim id As String = nextID.ToString()
                 nextID += 1
-                users(id) = New User With {.Name = form("ccName"), .Mobile = form("ccMobile"), .Email = form("ccEmail"), .Pwd = form("ccPwd")}
+                users(id) = UserFrom(form)
                 Return "ok-" & id
             Case "/chkvalue_xhr"
                 Return CheckValue(form("ccField"), form("ccValue"), userID)
@@ -77,7 +76,7 @@ Module WebApi
                 Return "fail"
             Case "/userupdate_xhr"
                 If Not users.ContainsKey(userID) Then Return "no such user"
-                users(userID) = New User With {.Name = form("ccName"), .Mobile = form("ccMobile"), .Email = form("ccEmail"), .Pwd = form("ccPwd")}
+                users(userID) = UserFrom(form)
                 Return "ok"
             Case "/send_mail"
                 Dim mail As New Dictionary(Of String, String)
@@ -96,6 +95,10 @@ Module WebApi
                 Return appInfo.ToJsonString()
         End Select
         Return Nothing
+    End Function
+
+    Private Function UserFrom(form As IFormCollection) As User
+        Return New User With {.Name = form("ccName"), .Mobile = form("ccMobile"), .Email = form("ccEmail"), .Pwd = form("ccPwd")}
     End Function
 
     ''' <summary>
