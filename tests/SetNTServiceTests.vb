@@ -99,16 +99,49 @@ Public Class SetNTServiceTests
     End Sub
 
     <Fact>
-    Public Sub UpdateIsCheckedAndDownloaded()
+    Public Sub ServerAddressIsSetEncryptedAndReadBack()
+        Dim frm As New FrmSetSve
+        OpenSetSve(frm, "admin")
+        frm.TextBox1.Text = ""
+        Assert.Equal({"请输入侦听IP地址。"}, MessagesOf(Sub() frm.Set_IP.PerformClick()))
+        frm.TextBox1.Text = "10.1.2.3"
+        Assert.Equal({"设置成功。IS=10.1.2.3"}, MessagesOf(Sub() frm.Set_IP.PerformClick()))
+        Dim hidden As String = frm.GetMyINI("CntCxIS", "IS", Path.Combine(Application.StartupPath, "Mcstx.ini"))
+        Assert.NotEqual("", hidden)
+        Assert.DoesNotContain("10.1.2.3", hidden)
+        frm.TextBox1.Text = ""
+        frm.Get_IP.PerformClick()
+        Assert.Equal("10.1.2.3", frm.TextBox1.Text)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ProductIsSavedAsTheProgramToGuard()
+        Dim frm As New FrmSetSve
+        OpenSetSve(frm, "admin")
+        Dim ini As String = Path.Combine(Application.StartupPath, "Mcstx.ini")
+        Assert.Equal({"保存设置成功。当前进程设置为：EvtaLin.exe"}, MessagesOf(Sub() frm.SaveSetBtn.PerformClick()))
+        Assert.Equal("EvtaLin.exe", frm.GetMyINI("GuardInfo", "ExeName", ini))
+        frm.RadioMstx.Checked = True
+        Assert.Equal(Application.StartupPath & "\MstxWinClient.exe", frm.cAutoRunExePathTxt.Text)
+        MessagesOf(Sub() frm.SaveSetBtn.PerformClick())
+        Assert.Equal("MstxWinClient.exe", frm.GetMyINI("GuardInfo", "ExeName", ini))
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub UpdateIsCheckedDownloadedAndRemembered()
         Dim frm As New FrmSetSve
         OpenSetSve(frm, "admin")
         Dim saved As String = Path.Combine(Application.StartupPath, "UpdateFiles.zip")
         IO.File.Delete(saved)
+        frm.SetMyINI("AppInfo", "cVersion", "2.0.9", Path.Combine(Application.StartupPath, "Mcstx.ini"))
         Dim messages = MessagesOf(Sub() frm.ChkUpdate.PerformClick(), DialogResult.Yes)
         Assert.Equal("有更新，现在下载更新吗？", messages(0))
         Assert.StartsWith("文件下载完成！保存路径: " & Application.StartupPath & "\UpdateFiles.zip;ver=2.1.0", messages(1))
         Assert.Equal("文件下载完成！", frm.txt_MsgOrProgress.Text)
         Assert.Equal(IO.File.ReadAllBytes(Path.Combine(RepoRoot(), "stubs", "WebApi", "download", "SmartMonitor", "ClientWin", "EvtaLin-Upt.zip")), IO.File.ReadAllBytes(saved))
+        Assert.Equal({"已经是最新版本，不需要更新"}, MessagesOf(Sub() frm.ChkUpdate.PerformClick()))
         frm.Close()
     End Sub
 
@@ -118,7 +151,7 @@ Public Class SetNTServiceTests
         Dim other As String = Unique("other")
         Dim otherMobile As String = Unique("134")
         http.CheckUserRegisterByPOST(other, otherMobile, "pw", other & "@example.com")
-        Dim name As String = Unique("user")
+        Dim name As String = Unique("用户")
         Dim cID As String = http.CheckUserRegisterByPOST(name, Unique("133"), "old", name & "@example.com").Split("-"c)(1)
 
         Assert.Equal("用户ID不存在，如果不知道请联系管理员。请重新输入！", http.SaveUserInfo_ToSvr("0", name, "pw", "1", "e"))
@@ -134,8 +167,15 @@ Public Class SetNTServiceTests
         frm.txt_UserMail.Text = name & "@example.com"
         frm.txt_UserMobile.Text = Unique("131")
         Assert.Equal({"用户登录验证失败，请检查输入信息是否正确。"}, MessagesOf(Sub() frm.btn_CheckLogon.PerformClick()))
-        MessagesOf(Sub() frm.btn_SaveUserInfo.PerformClick())
+        Assert.Equal({"保存结果：成功！"}, MessagesOf(Sub() frm.btn_SaveUserInfo.PerformClick()))
         Assert.Equal({"用户登录验证成功！"}, MessagesOf(Sub() frm.btn_CheckLogon.PerformClick()))
+        Dim boxes = {frm.txt_UserID, frm.txt_UserName, frm.txt_UserPwd, frm.txt_UserMail, frm.txt_UserMobile}
+        Dim typed = boxes.Select(Function(box) box.Text).ToList()
+        For Each box As TextBox In boxes
+            box.Text = ""
+        Next
+        frm.btn_LoadUserInfo.PerformClick()
+        Assert.Equal(typed, boxes.Select(Function(box) box.Text))
         frm.txt_UserName.Text = other
         Assert.Equal({"保存结果：失败！用户名称已存在，请更换用户名！"}, MessagesOf(Sub() frm.btn_SaveUserInfo.PerformClick()))
         frm.Close()
