@@ -151,7 +151,7 @@ Public Class SetNTServiceTests
         Dim other As String = Unique("other")
         Dim otherMobile As String = Unique("134")
         http.CheckUserRegisterByPOST(other, otherMobile, "pw", other & "@example.com")
-        Dim name As String = Unique("用户")
+        Dim name As String = Unique("u") & "张三"
         Dim cID As String = http.CheckUserRegisterByPOST(name, Unique("133"), "old", name & "@example.com").Split("-"c)(1)
 
         Assert.Equal("用户ID不存在，如果不知道请联系管理员。请重新输入！", http.SaveUserInfo_ToSvr("0", name, "pw", "1", "e"))
