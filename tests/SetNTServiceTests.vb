@@ -88,6 +88,30 @@ Public Class SetNTServiceTests
     End Sub
 
     <Fact>
+    Public Sub MainProgramIsRunCheckedAndClosed()
+        Dim frm As New FrmSetSve
+        OpenSetSve(frm, "admin")
+        ' Started from a path with "\", EvtaLin finds its assemblies by MONO_PATH, as the README says.
+        Environment.SetEnvironmentVariable("MONO_PATH", Application.StartupPath)
+        Dim before = Process.GetProcesses().Select(Function(p) p.Id).ToList()
+        Assert.Equal({"已经启动主程序。"}, MessagesOf(Sub() frm.RunApp.PerformClick()))
+        Dim evtaLin As Process = Process.GetProcesses().Single(Function(p) Not before.Contains(p.Id) AndAlso p.ProcessName.StartsWith("mono"))
+        Try
+            Dim check = Function() MessagesOf(Sub() frm.ChkRunBtn.PerformClick(), DialogResult.No).Single()
+            Dim deadline As DateTime = DateTime.Now.AddSeconds(30)
+            Do Until check() = "主程序已经运行。" OrElse DateTime.Now > deadline
+            Loop
+            Assert.Equal("主程序已经运行。", check())
+            Assert.Equal({"已经关闭主程序。"}, MessagesOf(Sub() frm.CloseApp.PerformClick()))
+            Assert.True(evtaLin.WaitForExit(10000))
+            Assert.Equal("主程序未运行。要运行吗", check())
+        Finally
+            If Not evtaLin.HasExited Then evtaLin.Kill()
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ServerAddressComesBackFromItsEncryption()
         Dim frm As New FrmSetSve
         For i As Integer = 1 To 3000

@@ -30,7 +30,7 @@ Public Class FrmSetSve
 
     Public Declare Function FindWindowEx Lib "user32" Alias "FindWindowExA" (ByVal hWnd As IntPtr, ByVal hWnd1 As IntPtr, ByVal lpsz As String, ByVal lpsz1 As String) As IntPtr
 
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lclassName As String, ByVal windowTitle As String) As Integer
+    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lclassName As String, ByVal windowTitle As String) As Integer
 
     Private Sub SetServiceBtn_Click(sender As Object, e As EventArgs) Handles SetServiceBtn.Click
         Dim cSvcName As String
