@@ -99,9 +99,11 @@ Public Class SetNTServiceTests
         Try
             Dim check = Function() MessagesOf(Sub() frm.ChkRunBtn.PerformClick(), DialogResult.No).Single()
             Dim deadline As DateTime = DateTime.Now.AddSeconds(30)
-            Do Until check() = "主程序已经运行。" OrElse DateTime.Now > deadline
-            Loop
-            Assert.Equal("主程序已经运行。", check())
+            Dim answer As String
+            Do
+                answer = check()
+            Loop Until answer = "主程序已经运行。" OrElse DateTime.Now > deadline
+            Assert.Equal("主程序已经运行。", answer)
             Assert.Equal({"已经关闭主程序。"}, MessagesOf(Sub() frm.CloseApp.PerformClick()))
             Assert.True(evtaLin.WaitForExit(10000))
             Assert.Equal("主程序未运行。要运行吗", check())
