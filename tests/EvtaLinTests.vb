@@ -153,7 +153,7 @@ Public Class EvtaLinTests
         frm.Show()
         frm.cName.Text = name
         frm.cMobile.Text = Unique("138")
-        frm.cEmail.Text = name & "@example.com"
+        frm.cEmail.Text = name & "+x@example.com"
         frm.cPwd1.Text = "pw 1&2"
         frm.cPwd2.Text = "pw 1&2"
         Dim messages = MessagesOf(Sub() frm.OK.PerformClick())
@@ -161,8 +161,13 @@ Public Class EvtaLinTests
         Assert.Equal({"注册成功！你的临时ID号是：" & cID & "，请使用此ID号登录，有效期一个月。"}, messages)
         Assert.Equal(name, doFile.GetMyINI("UserInfo", "cName", iniFile))
         Assert.Equal(frm.cMobile.Text, doFile.GetMyINI("UserInfo", "cMobile", iniFile))
-        Assert.Equal(name & "@example.com", doFile.GetMyINI("UserInfo", "cEmail", iniFile))
+        Assert.Equal(name & "+x@example.com", doFile.GetMyINI("UserInfo", "cEmail", iniFile))
+        Assert.DoesNotContain("pw 1&2", File.ReadAllText(iniFile))
         Assert.True(frm.IsDisposed)
+        ' The server got the password and the email as they were typed.
+        Dim http As New StackHttpClient(EvtaLinMain.webServerIP)
+        Assert.True(http.UserLogin(cID, name, "pw 1&2"))
+        Assert.Equal("exists", http.CheckFieldValueByPOST("email", name & "+x@example.com", ""))
     End Sub
 
     <Fact>
@@ -194,7 +199,7 @@ Public Class EvtaLinTests
     <Fact>
     Public Sub LoginAcceptsTheRightPasswordOnly()
         Dim name As String = Unique("user")
-        Dim cID As String = New StackHttpClient(EvtaLinMain.webServerIP).CheckUserRegisterByPOST(name, Unique("135"), "secret", name & "@example.com").Split("-"c)(1)
+        Dim cID As String = New StackHttpClient(EvtaLinMain.webServerIP).CheckUserRegisterByPOST(name, Unique("135"), "se+cr&et", name & "@example.com").Split("-"c)(1)
         EvtaLinMain.cName = name
         Dim frm As New FrmLogin(cID)
         frm.Show()
@@ -204,13 +209,19 @@ Public Class EvtaLinTests
         frm.UsernameTextBox.Text = ""
         Assert.Equal({"用户名不能为空。"}, MessagesOf(Sub() frm.OK.PerformClick()))
         frm.UsernameTextBox.Text = cID
-        frm.PasswordTextBox.Text = "secret"
+        frm.PasswordTextBox.Text = "se+cr&et"
         Assert.Equal({"登录成功！"}, MessagesOf(Sub() frm.OK.PerformClick()))
         Assert.True(EvtaLinMain.isLogined)
         Assert.Equal(cID, EvtaLinMain.cID)
         Assert.Equal(cID, doFile.GetMyINI("UserInfo", "cID", iniFile))
         Assert.Equal(name, doFile.GetMyINI("UserInfo", "cName", iniFile))
-        Assert.Equal("secret", doFile.GetMyINI("UserInfo", "cPwd", iniFile))
+        Assert.DoesNotContain("se+cr&et", File.ReadAllText(iniFile))
+        ' The main window reads the saved password back.
+        EvtaLinMain.cPwd = ""
+        Dim main As New EvtaLinMain
+        main.Show()
+        Assert.Equal("se+cr&et", EvtaLinMain.cPwd)
+        main.Close()
     End Sub
 
     <Fact>
@@ -230,10 +241,13 @@ Public Class EvtaLinTests
 
     <Fact>
     Public Sub AddressReportReachesTheServer()
-        Dim address = IPAddress.Parse("192.0.2." & (DateTime.Now.Second + 1).ToString())
         Dim http As New StackHttpClient(EvtaLinMain.webServerIP)
-        http.HttpWebRq_GetTo_NorneRio(address)
-        Assert.Equal(address.ToString(), File.ReadAllLines(Path.Combine(RepoRoot(), "bin", "WebApi", "tp_info.txt")).Last())
+        ' Each report gives its connection back, so the third is not held up by the first two.
+        For i As Integer = 1 To 3
+            Dim address = IPAddress.Parse("192.0.2." & i.ToString())
+            Assert.True(Task.Run(Sub() http.HttpWebRq_GetTo_NorneRio(address)).Wait(10000), "report " & i & " hung")
+            Assert.Equal(address.ToString(), File.ReadAllLines(Path.Combine(RepoRoot(), "bin", "WebApi", "tp_info.txt")).Last())
+        Next
     End Sub
 
 End Class

@@ -44,14 +44,14 @@ Public Class FrmRegister
 
         ' 注册远程用户（新建账号）
         Dim RetStr As String = myHttp.CheckUserRegisterByPOST(cName.Text, cMobile.Text, cPwd1.Text, cEmail.Text)
-        Dim isStrOK As String = RetStr.Trim.Substring(0, 3)
+        Dim isStrOK As String = Strings.Left(Trim(RetStr), 3)
 
         ' 登记（本地config 注册信息（ID、name、mobile、pwd）; 远程添加一个新用户。)
         If isStrOK.Equals("ok-") Or isStrOK = "ok-" Then
             Dim cID As String = RetStr.Split(Chr(45))(1)
             doFile.SetMyINI("UserInfo", "cID", cID, Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cName", cName.Text, Application.StartupPath + "\Mellalix.ini")
-            doFile.SetMyINI("UserInfo", "cPwd", cPwd1.Text, Application.StartupPath + "\Mellalix.ini")
+            doFile.SetMyINI("UserInfo", "cPwd", Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(cPwd1.Text), Nothing, DataProtectionScope.CurrentUser)), Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cMobile", cMobile.Text, Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cEmail", cEmail.Text, Application.StartupPath + "\Mellalix.ini")
             MsgBox("注册成功！你的临时ID号是：" + cID + "，请使用此ID号登录，有效期一个月。")
@@ -69,6 +69,7 @@ Public Class FrmRegister
     end sub
 
     Private Sub loginBtn_Click(sender As Object, e As EventArgs) Handles loginBtn.Click
+        meCloseFlag = 1
         Me.Close()
         Dim loginForm As New FrmLogin(EvtaLinMain.cID)
         loginForm.ShowDialog()

@@ -20,7 +20,7 @@ Public Class StackHttpClient
     Public Function UserLogin(userID As String, userName As String, userPwd As String) As Boolean
         Dim cParamUrl = cUrl & "/login_xhr"
         ' ccTel is always sent as 0000.
-        Dim cParamData = "ccUser=" & userID & "&ccName=" & userName & "&ccPwd=" & userPwd & "&ccTel=0000"
+        Dim cParamData = "ccUser=" & WebUtility.UrlEncode(userID) & "&ccName=" & WebUtility.UrlEncode(userName) & "&ccPwd=" & WebUtility.UrlEncode(userPwd) & "&ccTel=0000"
         Dim rtv = PostData(cParamUrl, cParamData)
         ' Login counts only when the body is exactly "ok". If the request throws, isLogined keeps
         ' its earlier value.
@@ -44,14 +44,14 @@ Public Class StackHttpClient
     Public Function CheckFieldValueByPOST(cField As String, cValue As String, cUserID As String) As String
         'check field value by post function
         Dim cParamUrl = cUrl & "/chkvalue_xhr"
-        Dim cParamData = "ccField=" & cField & "&ccValue=" & cValue & "&ccUser=" & cUserID
+        Dim cParamData = "ccField=" & WebUtility.UrlEncode(cField) & "&ccValue=" & WebUtility.UrlEncode(cValue) & "&ccUser=" & WebUtility.UrlEncode(cUserID)
         Dim rtv = PostData(cParamUrl, cParamData)
         Return rtv
     End Function
 
     Public Function CheckUserRegisterByPOST(cName As String, cMobile As String, cPwd As String, cEmail As String) As String
         Dim cParamUrl = cUrl & "/register_xhr"
-        Dim cParamData = "ccMobile=" & cMobile & "&ccName=" & cName & "&ccPwd=" & cPwd & "&ccEmail=" & cEmail
+        Dim cParamData = "ccMobile=" & WebUtility.UrlEncode(cMobile) & "&ccName=" & WebUtility.UrlEncode(cName) & "&ccPwd=" & WebUtility.UrlEncode(cPwd) & "&ccEmail=" & WebUtility.UrlEncode(cEmail)
         Dim rtv = PostData(cParamUrl, cParamData)
         Return rtv
     End Function
@@ -69,10 +69,10 @@ Public Class StackHttpClient
         Dim Request = DirectCast(WebRequest.Create(url & "?" & data), HttpWebRequest)
         '设置用GET方式传值
         Request.Method = "GET"
-        Dim hwrs As WebResponse = Request.GetResponse
-        '获取返回值
-        Dim sReader As New StreamReader(hwrs.GetResponseStream)
-        Return sReader.ReadToEnd()
+        Using hwrs As WebResponse = Request.GetResponse, sReader As New StreamReader(hwrs.GetResponseStream)
+            '获取返回值
+            Return sReader.ReadToEnd()
+        End Using
 
     End Function
 
@@ -104,9 +104,9 @@ Public Class StackHttpClient
         ' Exactly ContentLength bytes must be written before GetResponse sends the request.
         requestStream.Close()
         '获取页面返回的流内容
-        Dim response As WebResponse = Request.GetResponse()
-        Dim sReader As New StreamReader(response.GetResponseStream)
-        Return sReader.ReadToEnd()
+        Using response As WebResponse = Request.GetResponse(), sReader As New StreamReader(response.GetResponseStream)
+            Return sReader.ReadToEnd()
+        End Using
     End Function
 
     ''' <summary>
@@ -135,9 +135,9 @@ Public Class StackHttpClient
         requestStream.Write(postDataBytes, 0, postDataBytes.Length)
         requestStream.Close()
         '获取页面返回的流内容
-        Dim responseResult As WebResponse = wbRequst.GetResponse()
-        Dim requestResult As New StreamReader(responseResult.GetResponseStream)
-        Return requestResult.ReadToEnd()
+        Using responseResult As WebResponse = wbRequst.GetResponse(), requestResult As New StreamReader(responseResult.GetResponseStream)
+            Return requestResult.ReadToEnd()
+        End Using
     End Function
 
     Public Sub HttpWebRq_GetTo_NorneRio(myIP As IPAddress)
@@ -156,6 +156,7 @@ Public Class StackHttpClient
         Dim myResponse As WebResponse = wbRequst.GetResponse()
         ' 从流读取字符串放在结果中
         Dim sr As StreamReader = New StreamReader(myResponse.GetResponseStream())
+        sr.Close()
     End Sub
 
 

@@ -46,14 +46,18 @@ Namespace FleckWebSocketVb
                                         Console.WriteLine("Open!")
                                         ' A client joins the list only once its handshake has
                                         ' opened.
-                                        allSockets.Add(socket)
+                                        SyncLock allSockets
+                                            allSockets.Add(socket)
+                                        End SyncLock
                                         socket.Send("OK--mitalin")
                                     End Sub
 
                     ' 连接关闭时
                     socket.OnClose = Sub()
                                          Console.WriteLine("Close!")
-                                         allSockets.Remove(socket)
+                                         SyncLock allSockets
+                                             allSockets.Remove(socket)
+                                         End SyncLock
                                      End Sub
 
                     ' 接收消息时，广播给所有连接的客户端
@@ -62,7 +66,9 @@ Namespace FleckWebSocketVb
                                            ' ToList copies the list first, so opens and closes on
                                            ' other connections do not change the loop while it
                                            ' runs. The sender also gets its own echo.
-                                           allSockets.ToList().ForEach(Sub(s) s.Send("Echo: " & message))
+                                           SyncLock allSockets
+                                               allSockets.ToList().ForEach(Sub(s) s.Send("Echo: " & message))
+                                           End SyncLock
                                        End Sub
                 End Sub)
         End Sub
@@ -72,9 +78,11 @@ Namespace FleckWebSocketVb
             Try
                 ' Iterates over a copy for the same reason as the echo. Before SvrListen runs,
                 ' allSockets is Nothing, and the exception is only logged.
-                For Each s In allSockets.ToList()
-                    s.Send(data)
-                Next
+                SyncLock allSockets
+                    For Each s In allSockets.ToList()
+                        s.Send(data)
+                    Next
+                End SyncLock
             Catch ex As Exception
                 Console.WriteLine("Send-Byte--Err:" & ex.ToString())
             End Try
@@ -82,9 +90,11 @@ Namespace FleckWebSocketVb
         ' 主动向所有客户端发送文本
         Public Sub SendData(data As String)
             Try
-                For Each s In allSockets.ToList()
-                    s.Send(data)
-                Next
+                SyncLock allSockets
+                    For Each s In allSockets.ToList()
+                        s.Send(data)
+                    Next
+                End SyncLock
             Catch ex As Exception
                 Console.WriteLine("Send-Text-Err:" & ex.ToString())
             End Try
