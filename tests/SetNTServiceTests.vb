@@ -107,10 +107,40 @@ Public Class SetNTServiceTests
             Assert.Equal({"已经关闭主程序。"}, MessagesOf(Sub() frm.CloseApp.PerformClick()))
             Assert.True(evtaLin.WaitForExit(10000))
             Assert.Equal("主程序未运行。要运行吗", check())
+
+            ' A main window that will not close is asked for a while, then reported as still running.
+            Dim allowClose As Boolean = False
+            Dim stubborn As Form = Nothing
+            ' Its own thread goes on running after it closes, so that its window really goes.
+            Dim ui As New Threading.Thread(Sub()
+                                               stubborn = New Form With {.Text = "EvtaLinMain"}
+                                               AddHandler stubborn.FormClosing, Sub(sender, e) e.Cancel = Not allowClose
+                                               stubborn.Show()
+                                               Application.Run()
+                                           End Sub) With {.IsBackground = True}
+            ui.Start()
+            Do Until stubborn IsNot Nothing AndAlso stubborn.Visible
+                Threading.Thread.Sleep(100)
+            Loop
+            Using giveUp As New Threading.Timer(Sub(state) allowClose = True, Nothing, 20000, Threading.Timeout.Infinite)
+                Assert.Equal({"主程序已经运行。"}, MessagesOf(Sub() frm.CloseApp.PerformClick()))
+            End Using
+            allowClose = True
+            stubborn.Invoke(Sub() stubborn.Close())
         Finally
             If Not evtaLin.HasExited Then evtaLin.Kill()
             frm.Close()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub AddressReportGivesItsConnectionBack()
+        Dim http As New StackHttpClient("www.portal.example")
+        For i As Integer = 1 To 3
+            Dim address = Net.IPAddress.Parse("198.51.100." & i.ToString())
+            Assert.True(Task.Run(Sub() http.HttpWebRq_GetTo_NorneRio(address)).Wait(10000), "report " & i & " hung")
+            Assert.Equal(address.ToString(), File.ReadAllLines(Path.Combine(RepoRoot(), "bin", "WebApi", "tp_info.txt")).Last())
+        Next
     End Sub
 
     <Fact>
@@ -194,6 +224,7 @@ Public Class SetNTServiceTests
         frm.txt_UserMobile.Text = Unique("131")
         Assert.Equal({"用户登录验证失败，请检查输入信息是否正确。"}, MessagesOf(Sub() frm.btn_CheckLogon.PerformClick()))
         Assert.Equal({"保存结果：成功！"}, MessagesOf(Sub() frm.btn_SaveUserInfo.PerformClick()))
+        Assert.DoesNotContain("new pw&1", File.ReadAllText(Path.Combine(Application.StartupPath, "Mcstx.ini")))
         Assert.Equal({"用户登录验证成功！"}, MessagesOf(Sub() frm.btn_CheckLogon.PerformClick()))
         Dim boxes = {frm.txt_UserID, frm.txt_UserName, frm.txt_UserPwd, frm.txt_UserMail, frm.txt_UserMobile}
         Dim typed = boxes.Select(Function(box) box.Text).ToList()

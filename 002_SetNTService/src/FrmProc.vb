@@ -77,8 +77,8 @@ Public Class FrmProc
                 pFile = ""
             End Try
             ' A match needs both the name and a path containing exeFileName; an unreadable path is
-            ' empty here, so that process never counts as running. Contains is case-sensitive.
-            If pName = BravelinProcessName And pFile.Contains(exeFileName) Then
+            ' empty here, so that process never counts as running. The path matches without regard to case.
+            If pName = BravelinProcessName And pFile.IndexOf(exeFileName, StringComparison.OrdinalIgnoreCase) >= 0 Then
                 Return True
             End If
         Next

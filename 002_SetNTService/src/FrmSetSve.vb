@@ -277,6 +277,7 @@ Public Class FrmSetSve
         key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\wow6432node\\microsoft\\windows\\currentversion\\run", True)
 
         If Not System.Environment.Is64BitOperatingSystem Then
+            key?.Close()
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\microsoft\\windows\\currentversion\\run", True)
         End If
 
@@ -288,6 +289,7 @@ Public Class FrmSetSve
             key.DeleteValue(cAppName)
             key.SetValue(cAppName, cAppPath)
         End If
+        key.Close()
         xml.SaveElement("Reg", "xpath", "True")
         MsgBox("成功设置。当前设置：" & cAppPath)
     End Sub
@@ -298,6 +300,7 @@ Public Class FrmSetSve
         key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\wow6432node\\microsoft\\windows\\currentversion\\run", True)
 
         If Not System.Environment.Is64BitOperatingSystem Then
+            key?.Close()
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\microsoft\\windows\\currentversion\\run", True)
         End If
 
@@ -306,6 +309,7 @@ Public Class FrmSetSve
             key.DeleteValue(cAppName)
             CurrentValue = key.GetValue(cAppName)     ' Check for a current setting...
         Loop
+        key.Close()
 
         MsgBox("成功删除。当前设置：" & CurrentValue)
     End Sub
@@ -316,10 +320,12 @@ Public Class FrmSetSve
         key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\wow6432node\\microsoft\\windows\\currentversion\\run", True)
 
         If Not System.Environment.Is64BitOperatingSystem Then
+            key?.Close()
             key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\\microsoft\\windows\\currentversion\\run", True)
         End If
 
         CurrentValue = key.GetValue(cAppName)     ' Check for a current setting...
+        key.Close()
 
         If CurrentValue = Nothing Then
 
@@ -389,7 +395,11 @@ Public Class FrmSetSve
     End Sub
     Private Sub CloseApp_Click(sender As Object, e As EventArgs) Handles CloseApp.Click
         Me.CloseMyWinApp(mainFormName, False)
-        MsgBox("已经关闭主程序。")
+        If CheckMyWinApp(mainFormName) = True Then
+            MsgBox("主程序已经运行。")
+        Else
+            MsgBox("已经关闭主程序。")
+        End If
     End Sub
 
     Private Function CheckMyWinApp(cWinTitle As String) As Boolean
@@ -419,7 +429,11 @@ Public Class FrmSetSve
             cWinClass = vbNullString
             mWinHnd = Me.FindWindow(cWinClass, cWinTitle)
 
-            Do While mWinHnd <> 0
+            ' A window that does not close is asked again for about five seconds, then left open.
+            Dim nTry As Integer = 0
+            Do While mWinHnd <> 0 And nTry < 50
+                Threading.Thread.Sleep(100)
+                nTry = nTry + 1
                 If UsePost = False Then
                     Dim result3 As Integer = Me.SendMessage(mWinHnd, WM_CLOSE, 0, 0)
                 Else
@@ -576,7 +590,7 @@ LabErr:
         On Error Resume Next '防止出错
         Dim IniBuf As String
         Dim RetCount As Integer
-        IniBuf = Space(256)
+        IniBuf = Space(1024)
         RetCount = CInt(GetPrivateProfileString(mSection, keyword, "", IniBuf, IniBuf.Length, MyIni))
         GetMyINI = Strings.Left(IniBuf, RetCount)
     End Function
@@ -880,6 +894,7 @@ LabErr:
 
         If userID = "" Or userPwd = "" Or userEmail = "" Or userMobile = "" Or userName = "" Then
             MsgBox("所有字段都不能为空。")
+            Return
         End If
 
         ' 调用UserLogin函数执行登录验证
@@ -905,7 +920,7 @@ LabErr:
             Dim userInfo As New Dictionary(Of String, String) From {
             {"cID", userID},
             {"cName", userName},
-            {"cPwd", userPwd},
+            {"cPwd", Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(userPwd), Nothing, DataProtectionScope.CurrentUser))},
             {"cEmail", userEmail},
             {"cMobile", userMobile}
         }
@@ -960,6 +975,13 @@ LabErr:
             ' 遍历字典，获取值并设置文本框的内容
             For Each kvp As KeyValuePair(Of String, TextBox) In userInfo
                 Dim value As String = GetMyINI(cSection, kvp.Key, userInfoIni)
+                If kvp.Key = "cPwd" Then
+                    Try
+                        value = System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(value), Nothing, DataProtectionScope.CurrentUser))
+                    Catch ex As Exception
+                        ' A password saved in plain text before stays as it is.
+                    End Try
+                End If
                 kvp.Value.Text = value
 
                 If Not String.IsNullOrWhiteSpace(value) Then

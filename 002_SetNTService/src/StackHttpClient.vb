@@ -111,8 +111,9 @@ Public Class StackHttpClient
         Dim req As HttpWebRequest = DirectCast(HttpWebRequest.Create(url & "?" & data), HttpWebRequest)
         req.Method = "GET"
 
-        Dim repStream As StreamReader = New StreamReader(req.GetResponse().GetResponseStream())
-        Return repStream.ReadToEnd()
+        Using repStream As StreamReader = New StreamReader(req.GetResponse().GetResponseStream())
+            Return repStream.ReadToEnd()
+        End Using
     End Function
     ''' <summary>
     ''' Shared, and changes ServicePointManager settings for every request in the process, not only
@@ -139,8 +140,9 @@ Public Class StackHttpClient
         reqStream.Close()
 
         ' For an error status code, GetResponse throws WebException, which is not caught here.
-        Dim repStream As StreamReader = New StreamReader(req.GetResponse().GetResponseStream())
-        Return repStream.ReadToEnd()
+        Using repStream As StreamReader = New StreamReader(req.GetResponse().GetResponseStream())
+            Return repStream.ReadToEnd()
+        End Using
     End Function
 
     Private Function HttpWebRq_PostData(site As String, message As String) As String
@@ -165,6 +167,7 @@ Public Class StackHttpClient
         Dim responsestream As StreamReader = New StreamReader(responset1.GetResponseStream())
 
         Dim strresult As String = responsestream.ReadToEnd()
+        responsestream.Close()
         Return strresult
     End Function
     ''' <summary>
@@ -183,6 +186,7 @@ Public Class StackHttpClient
 
         Dim resp As WebResponse = req.GetResponse()
         Dim read As New System.IO.StreamReader(resp.GetResponseStream)
+        read.Close()
     End Sub
     ''' <summary>
     ''' SSL/TLS (Transport Layer Security) see also: https://en.wikipedia.org/wiki/Transport_Layer_Security
