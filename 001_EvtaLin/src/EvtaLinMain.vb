@@ -21,12 +21,7 @@ Public Class EvtaLinMain
         Dim iniFile As String = Application.StartupPath & "\Mellalix.ini"
         cID = doFile.GetMyINI("UserInfo", "cID", iniFile)
         cName = doFile.GetMyINI("UserInfo", "cName", iniFile)
-        cPwd = doFile.GetMyINI("UserInfo", "cPwd", iniFile)
-        Try
-            cPwd = System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(cPwd), Nothing, DataProtectionScope.CurrentUser))
-        Catch ex As Exception
-            ' A password saved in plain text before stays as it is.
-        End Try
+        cPwd = doFile.UnprotectPwd(doFile.GetMyINI("UserInfo", "cPwd", iniFile))
 
         wsServer = New FleckWebSocketVb.ServerByFleck()
         wsServer.SvrListen()

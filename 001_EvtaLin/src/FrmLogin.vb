@@ -31,7 +31,7 @@ Public Class FrmLogin
                 EvtaLinMain.cPwd = PasswordTextBox.Text
                 doFile.SetMyINI("UserInfo", "cID", EvtaLinMain.cID, Application.StartupPath & "\Mellalix.ini")
                 doFile.SetMyINI("UserInfo", "cName", EvtaLinMain.cName, Application.StartupPath & "\Mellalix.ini")
-                doFile.SetMyINI("UserInfo", "cPwd", Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(EvtaLinMain.cPwd), Nothing, DataProtectionScope.CurrentUser)), Application.StartupPath & "\Mellalix.ini")
+                doFile.SetMyINI("UserInfo", "cPwd", doFile.ProtectPwd(EvtaLinMain.cPwd), Application.StartupPath & "\Mellalix.ini")
                 MsgBox("登录成功！")
                 Me.Close()
             End If

@@ -51,7 +51,7 @@ Public Class FrmRegister
             Dim cID As String = RetStr.Split(Chr(45))(1)
             doFile.SetMyINI("UserInfo", "cID", cID, Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cName", cName.Text, Application.StartupPath + "\Mellalix.ini")
-            doFile.SetMyINI("UserInfo", "cPwd", Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(cPwd1.Text), Nothing, DataProtectionScope.CurrentUser)), Application.StartupPath + "\Mellalix.ini")
+            doFile.SetMyINI("UserInfo", "cPwd", doFile.ProtectPwd(cPwd1.Text), Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cMobile", cMobile.Text, Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cEmail", cEmail.Text, Application.StartupPath + "\Mellalix.ini")
             MsgBox("注册成功！你的临时ID号是：" + cID + "，请使用此ID号登录，有效期一个月。")

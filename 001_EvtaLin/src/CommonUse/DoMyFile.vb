@@ -37,6 +37,24 @@ Namespace Global.CommonUse
             File.WriteAllLines(MyIni, lines)
         End Sub
 
+        ''' <summary>
+        ''' The password as it is kept in the INI file: protected for this Windows user (DPAPI), in Base64.
+        ''' </summary>
+        Public Function ProtectPwd(ByVal cPwd As String) As String
+            Return Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(cPwd), Nothing, DataProtectionScope.CurrentUser))
+        End Function
+
+        ''' <summary>
+        ''' The password that ProtectPwd kept as cValue; a password saved in plain text before comes back as it is.
+        ''' </summary>
+        Public Function UnprotectPwd(ByVal cValue As String) As String
+            Try
+                Return System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(cValue), Nothing, DataProtectionScope.CurrentUser))
+            Catch ex As Exception
+                Return cValue
+            End Try
+        End Function
+
         Private Function ReadLines(MyIni As String) As List(Of String)
             If Not File.Exists(MyIni) Then Return New List(Of String)
             Return File.ReadAllLines(MyIni).ToList()
