@@ -47,8 +47,8 @@ Public Class FrmRegister
         Dim isStrOK As String = Strings.Left(Trim(RetStr), 3)
 
         ' 登记（本地config 注册信息（ID、name、mobile、pwd）; 远程添加一个新用户。)
-        If isStrOK.Equals("ok-") Or isStrOK = "ok-" Then
-            Dim cID As String = RetStr.Split(Chr(45))(1)
+        If isStrOK = "ok-" Then
+            Dim cID As String = RetStr.Split("-"c)(1)
             doFile.SetMyINI("UserInfo", "cID", cID, Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cName", cName.Text, Application.StartupPath + "\Mellalix.ini")
             doFile.SetMyINI("UserInfo", "cPwd", doFile.ProtectPwd(cPwd1.Text), Application.StartupPath + "\Mellalix.ini")

@@ -9,18 +9,18 @@ Imports System.Text.Json
 ''' timeout serves every call.
 ''' </summary>
 Public Class MailApiHelper
-    ' ★ 建议保持：复用 HttpClient
+    ' 复用 HttpClient
     Private Shared ReadOnly Http As New HttpClient() With {.Timeout = TimeSpan.FromSeconds(30)}
     ''' <summary>
     ''' 以 GET 方法调用 /send_mail
     ''' </summary>
     Public Shared Async Function MailSendByGET(cSvrIP As String, mailUser As String, mailHost As String, toMailAddr As String, cSubject As String, cText As String, cHtml As String, isSSL As String, mitalinToken As String) As Task(Of String)
         ' 拼出 GET 请求的完整地址
-        Dim urlPost As String = cSvrIP.TrimEnd("/"c) + "/send_mail"
+        Dim urlGet As String = cSvrIP.TrimEnd("/"c) + "/send_mail"
         Try
             ' Each value is URL-encoded, so spaces, ampersands and non-ASCII text reach the server
             ' as typed.
-            Return Await RequestByGet($"{urlPost}?cToken={WebUtility.UrlEncode(mitalinToken)}&UserName={WebUtility.UrlEncode(mailUser)}&mailHost={WebUtility.UrlEncode(mailHost)}&toEMail={WebUtility.UrlEncode(toMailAddr)}&cSubject={WebUtility.UrlEncode(cSubject)}&cText={WebUtility.UrlEncode(cText)}&cHtml={WebUtility.UrlEncode(cHtml)}&IsSSL={WebUtility.UrlEncode(isSSL)}", False)
+            Return Await RequestByGet($"{urlGet}?cToken={WebUtility.UrlEncode(mitalinToken)}&UserName={WebUtility.UrlEncode(mailUser)}&mailHost={WebUtility.UrlEncode(mailHost)}&toEMail={WebUtility.UrlEncode(toMailAddr)}&cSubject={WebUtility.UrlEncode(cSubject)}&cText={WebUtility.UrlEncode(cText)}&cHtml={WebUtility.UrlEncode(cHtml)}&IsSSL={WebUtility.UrlEncode(isSSL)}", False)
         Catch ex As Exception
             Console.WriteLine(ex.ToString())
             ' Callers get Nothing on any failure, including a timeout or a status outside 200-299.

@@ -8,7 +8,7 @@ Imports System.Threading
 ''' </summary>
 Public Class SocketTcpClient
     Private t As Thread
-    Private WithEvents clientScoket As Socket
+    Private WithEvents clientSocket As Socket
 
     Public Event TcpSvrDataComing(data As Byte())
     Public Event ConnectTcpSvrOk()
@@ -16,10 +16,10 @@ Public Class SocketTcpClient
 
     Public Sub ConnectToServer(ip As String, port As Integer)
         Try
-            clientScoket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
+            clientSocket = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
             ' IPAddress.Parse accepts only a literal address, so a host name raises
             ' ConnectTcpSvrFailed.
-            clientScoket.Connect(New IPEndPoint(IPAddress.Parse(ip), port))
+            clientSocket.Connect(New IPEndPoint(IPAddress.Parse(ip), port))
             t = New Thread(AddressOf ReceiveMessage)
             t.Start()
             ' The connect events are raised on the caller's thread. TcpSvrDataComing is raised on
@@ -32,19 +32,18 @@ Public Class SocketTcpClient
     Private Sub ReceiveMessage()
         On Error Resume Next
         While True
-            If clientScoket.Connected Then
+            If clientSocket.Connected Then
                 ' data(1024) holds 1025 bytes, so a longer message arrives over several events.
                 Dim data(1024) As Byte
                 ' length stays 0 when Receive throws on a closed socket.
                 Dim length As Integer = 0
-                length = clientScoket.Receive(data)
+                length = clientSocket.Receive(data)
                 If length > 0 Then
                     ' Only the received bytes are copied. For example, a length of 10 gives a
                     ' 10-byte array.
                     Dim dv = New Byte(length - 1) {}
                     Buffer.BlockCopy(data, 0, dv, 0, length)
                     RaiseEvent TcpSvrDataComing(dv)
-                    Dim msg = Encoding.UTF8.GetString(data)
                 Else
                     ' The server closed the connection, or turnOff closed the socket: the thread
                     ' ends, so turnOff's Join returns.
@@ -57,9 +56,9 @@ Public Class SocketTcpClient
     End Sub
     Public Sub SendMessage(message As String)
         On Error Resume Next
-        If (clientScoket.Connected) Then
+        If (clientSocket.Connected) Then
             Dim data As Byte() = Encoding.UTF8.GetBytes(message)
-            clientScoket.Send(data)
+            clientSocket.Send(data)
 
         Else
             ' Sending while disconnected raises ConnectTcpSvrFailed instead of throwing.
@@ -71,9 +70,9 @@ Public Class SocketTcpClient
 
     Public Sub turnOff()
         On Error Resume Next
-        If clientScoket IsNot Nothing Then
-            clientScoket.Close()
-            clientScoket.Dispose()
+        If clientSocket IsNot Nothing Then
+            clientSocket.Close()
+            clientSocket.Dispose()
             If t.IsAlive Then
                 t.Abort()
                 t.Join()

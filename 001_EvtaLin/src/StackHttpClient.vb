@@ -7,7 +7,7 @@ Imports System.Security.Cryptography.X509Certificates
 Public Class StackHttpClient
     ' Define a callback which confirms the authentication
     Private Shared _defaultServerCertificateValidationCallback As RemoteCertificateValidationCallback
-    Private Shared _overrideSmtpCertificateValidation As Boolean = False
+    Private Shared _overrideCertificateValidation As Boolean = False
     Private Shared _callbackLocker As Object = New Object
     Private cSrvIP As String = "www.app-server.example"
     Private cUrl As String = Nothing
@@ -62,7 +62,7 @@ Public Class StackHttpClient
         ' Every request method first stores the current process-wide callback, then installs
         ' OurCertificateValidation. This affects all HttpWebRequest traffic in the process.
         ServicePointManager.ServerCertificateValidationCallback = New Security.RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
 
         '这里的url是页面地址，Data是我们向目标页面传递的参数
@@ -85,7 +85,7 @@ Public Class StackHttpClient
 
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New Security.RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
         'Ｗebrequest（表单数据）的处理替换
         Dim Request = DirectCast(WebRequest.Create(url), HttpWebRequest)
@@ -116,16 +116,14 @@ Public Class StackHttpClient
         ' Install the certificate validation callback
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New Security.RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
         'Ｗebrequest（表单数据）的处理替换
         Dim wbRequst As WebRequest = WebRequest.Create(site)
-        '要发送的表单字段数据
-        Dim postData As String = message
         '对发送的数据进行编码
         Dim encoding As System.Text.Encoding = System.Text.Encoding.UTF8
         ' 将字符串采用UTF8编码,返回字节数组
-        Dim postDataBytes As Byte() = encoding.GetBytes(postData)
+        Dim postDataBytes As Byte() = encoding.GetBytes(message)
         '设置POST的数据类型和长度
         wbRequst.Method = "POST"
         wbRequst.ContentType = "application/x-www-form-urlencoded"
@@ -147,7 +145,7 @@ Public Class StackHttpClient
         ' Install the certificate validation callback
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New Security.RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
         'Ｗebrequest（表单数据）的处理替换
         Dim wbRequst As HttpWebRequest = DirectCast(WebRequest.Create(cSrvUrl), HttpWebRequest)
@@ -179,7 +177,7 @@ Public Class StackHttpClient
 
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New Security.RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
         ' The request is skipped entirely when Windows reports no network connection.
         If My.Computer.Network.IsAvailable = False Then
