@@ -39,8 +39,7 @@ Public Class CSysXML
         ' missing node or element jumps to L0.
         Dim xn As XmlNode = mXmlDoc.SelectSingleNode("//" & node)
         Dim xn2 As XmlNode = xn.SelectSingleNode(element)
-        Dim value = xn2.InnerText.ToString()
-        Return value
+        Return xn2.InnerText
 L0:
         ' Callers cannot tell this error text from a stored value with the same text.
         Return "Get Xml Error."

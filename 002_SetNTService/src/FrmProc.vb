@@ -15,8 +15,8 @@ Public Class FrmProc
     Private Sub FrmProc_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' This mode only reports and closes; the list is never filled.
         If _isShowAllProcess = False Then
-            Dim isRuning = isBravelinRunning().ToString
-            MsgBox("Bravelin-Running is " & isRuning)
+            Dim isRunning = isBravelinRunning().ToString
+            MsgBox("Bravelin-Running is " & isRunning)
             Me.Close()
             Exit Sub
         End If
@@ -35,7 +35,7 @@ Public Class FrmProc
 
         For Each p As Process In ProcArr
             Dim pId As String = p.Id.ToString()
-            Dim pName As String = p.ProcessName.ToString()
+            Dim pName As String = p.ProcessName
 
             Dim pFile As String = "0000"
 
@@ -57,9 +57,9 @@ Public Class FrmProc
             i = i + 1
 
         Next
-        '5.设置整行选中
+        '设置整行选中
         ListView1.FullRowSelect = True
-        '6.设置网格线
+        '设置网格线
         ListView1.GridLines = True
         ListView1.View = View.Details
     End Sub
@@ -67,7 +67,6 @@ Public Class FrmProc
     Private Function isBravelinRunning() As Boolean
         Dim ProcArr As Process() = Process.GetProcesses()
         For Each p As Process In ProcArr
-            Dim pId As String = p.Id.ToString()
             Dim pName As String = p.ProcessName
             Dim pFile As String = "0000"
 

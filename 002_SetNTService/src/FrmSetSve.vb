@@ -33,8 +33,6 @@ Public Class FrmSetSve
     Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lclassName As String, ByVal windowTitle As String) As Integer
 
     Private Sub SetServiceBtn_Click(sender As Object, e As EventArgs) Handles SetServiceBtn.Click
-        Dim cSvcName As String
-        Dim cSvcExePath As String
         Dim IsReady As Boolean = True
 
         If cServiceExePathTxt.Text <> "" Then
@@ -60,8 +58,6 @@ Public Class FrmSetSve
 
     End Sub
     Private Sub RemoveServiceBtn_Click(sender As Object, e As EventArgs) Handles RemoveServiceBtn.Click
-        Dim cSvcName As String
-        Dim cSvcExePath As String
         Dim IsReady As Boolean = True
 
         If cServiceExePathTxt.Text <> "" Then
@@ -231,8 +227,6 @@ Public Class FrmSetSve
     End Sub
     Private Sub ChkRegtBtn_Click(sender As Object, e As EventArgs) Handles ChkRegtBtn.Click
         Dim cAppName As String
-        Dim cAppPath As String
-        Dim bRtn As Boolean = False
 
         cAppName = regNameTxt.Text
         If cAppName = "" Then
@@ -421,9 +415,9 @@ Public Class FrmSetSve
         mWinHnd = Me.FindWindow(cWinClass, cWinTitle)
         If mWinHnd <> 0 Then
             If UsePost = False Then
-                Dim result2 As Integer = Me.SendMessage(mWinHnd, WM_CLOSE, 0, 0)
+                Me.SendMessage(mWinHnd, WM_CLOSE, 0, 0)
             Else
-                Dim result2 As Integer = Me.PostMessage(mWinHnd, WM_CLOSE, 0, 0)
+                Me.PostMessage(mWinHnd, WM_CLOSE, 0, 0)
             End If
 
             cWinClass = vbNullString
@@ -435,9 +429,9 @@ Public Class FrmSetSve
                 Threading.Thread.Sleep(100)
                 nTry = nTry + 1
                 If UsePost = False Then
-                    Dim result3 As Integer = Me.SendMessage(mWinHnd, WM_CLOSE, 0, 0)
+                    Me.SendMessage(mWinHnd, WM_CLOSE, 0, 0)
                 Else
-                    Dim result3 As Integer = Me.PostMessage(mWinHnd, WM_CLOSE, 0, 0)
+                    Me.PostMessage(mWinHnd, WM_CLOSE, 0, 0)
                 End If
 
                 cWinClass = vbNullString
@@ -451,7 +445,7 @@ Public Class FrmSetSve
     Private Function GetMyComputerIP() As System.Net.IPAddress
         'Get the IP address of the running computer
 
-        Dim hostName As String = System.Net.Dns.GetHostName().ToString()
+        Dim hostName As String = System.Net.Dns.GetHostName()
 
         Dim myIP As System.Net.IPAddress
 
@@ -459,9 +453,7 @@ Public Class FrmSetSve
         Dim host As System.Net.IPHostEntry = System.Net.Dns.GetHostByName(hostName)
         Dim ips As System.Net.IPAddress() = host.AddressList
         Dim k As Integer
-        Dim cIp As String = ""
         For k = 0 To UBound(ips)
-            cIp = cIp + ips(k).ToString + vbNewLine
             myIP = ips(k)
         Next
 
@@ -591,7 +583,7 @@ LabErr:
         Dim IniBuf As String
         Dim RetCount As Integer
         IniBuf = Space(1024)
-        RetCount = CInt(GetPrivateProfileString(mSection, keyword, "", IniBuf, IniBuf.Length, MyIni))
+        RetCount = GetPrivateProfileString(mSection, keyword, "", IniBuf, IniBuf.Length, MyIni)
         GetMyINI = Strings.Left(IniBuf, RetCount)
     End Function
 
@@ -772,9 +764,9 @@ LabErr:
         Dim savePath As String = Application.StartupPath & "\UpdateFiles.zip"
 
         Dim host As String = "update.example"
-        Dim directoryHandler As New StackHttpClient(host)
+        Dim myHttp As New StackHttpClient(host)
 
-        Dim jsonString As String = directoryHandler.GetData("http://update.example/app_update_check", "AppName=" & "BravelinClientWin")
+        Dim jsonString As String = myHttp.GetData("http://update.example/app_update_check", "AppName=" & "BravelinClientWin")
 
 
         If jsonString IsNot Nothing Then
@@ -803,7 +795,7 @@ LabErr:
                         txt_MsgOrProgress.Text = "Downloading, ..."
                         txt_MsgOrProgress.Refresh()
 
-                        Dim rs As String = directoryHandler.DownloadFileWithProgress(fileUrl, savePath, txt_MsgOrProgress)
+                        Dim rs As String = myHttp.DownloadFileWithProgress(fileUrl, savePath, txt_MsgOrProgress)
                         If rs = "ok" Then
                             MsgBox("文件下载完成！保存路径: " & savePath & ";ver=" & ver & ";cVer=" & cCurVer)
                             SetVersionToMyINI(ver)
@@ -890,7 +882,7 @@ LabErr:
         Dim userEmail As String = txt_UserMail.Text.Trim()
         Dim userMobile As String = txt_UserMobile.Text.Trim()
         Dim host As String = "update.example"
-        Dim directoryHandler As New StackHttpClient(host)
+        Dim myHttp As New StackHttpClient(host)
 
         If userID = "" Or userPwd = "" Or userEmail = "" Or userMobile = "" Or userName = "" Then
             MsgBox("所有字段都不能为空。")
@@ -898,7 +890,7 @@ LabErr:
         End If
 
         ' 调用UserLogin函数执行登录验证
-        If directoryHandler.UserLogin(userID, userName, userPwd, userMobile) Then
+        If myHttp.UserLogin(userID, userName, userPwd, userMobile) Then
             ' 登录成功，执行相应的操作
             MsgBox("用户登录验证成功！")
         Else
@@ -931,9 +923,9 @@ LabErr:
 
             ' 将数据发送到服务器，成功后再保存到本地并显示保存成功的消息
             Dim host As String = "update.example"
-            Dim directoryHandler As New StackHttpClient(host)
+            Dim myHttp As New StackHttpClient(host)
 
-            Dim cRet As String = directoryHandler.SaveUserInfo_ToSvr(userID, userName, userPwd, userMobile, userEmail)
+            Dim cRet As String = myHttp.SaveUserInfo_ToSvr(userID, userName, userPwd, userMobile, userEmail)
             If cRet.ToLower = "ok" Then
 
                 For Each kvp As KeyValuePair(Of String, String) In userInfo

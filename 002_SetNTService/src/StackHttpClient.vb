@@ -58,7 +58,6 @@ Public Class StackHttpClient
     ''' <returns></returns>
     Public Function SaveUserInfo_ToSvr(cUserID As String, cUserName As String, cUserPwd As String, cUserTel As String, cUserMail As String) As String
         Dim site As String = cUrl & "/chkvalue_xhr"
-        Dim data As String = "ccUser=" & cUserID
         ' The checks run in order and stop at the first one that fails. For userid an "ok" reply
         ' counts as failure; for name, mobile and email a reply other than "ok" does.
         If CheckFieldValueByPOST("userid", cUserID, cUserID) = True Then
@@ -106,7 +105,7 @@ Public Class StackHttpClient
         '解决SSL/TLS安全通道错误
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
         Dim req As HttpWebRequest = DirectCast(HttpWebRequest.Create(url & "?" & data), HttpWebRequest)
         req.Method = "GET"
@@ -125,7 +124,7 @@ Public Class StackHttpClient
         '解决SSL/TLS安全通道错误
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
         Dim req As HttpWebRequest = DirectCast(HttpWebRequest.Create(url), HttpWebRequest)
         req.Method = "POST"
@@ -149,12 +148,11 @@ Public Class StackHttpClient
         '解决SSL/TLS安全通道错误
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
 
 
         Dim request1 As WebRequest = WebRequest.Create(site)
-        Dim strbody As String = message
-        Dim tobytes As Byte() = System.Text.Encoding.UTF8.GetBytes(strbody)
+        Dim tobytes As Byte() = System.Text.Encoding.UTF8.GetBytes(message)
 
         request1.Method = "POST"
         request1.ContentType = "application/x-www-form-urlencoded"
@@ -180,7 +178,7 @@ Public Class StackHttpClient
         '解决SSL/TLS安全通道错误
         _defaultServerCertificateValidationCallback = ServicePointManager.ServerCertificateValidationCallback
         ServicePointManager.ServerCertificateValidationCallback = New RemoteCertificateValidationCallback(AddressOf OurCertificateValidation)
-        _overrideSmtpCertificateValidation = True
+        _overrideCertificateValidation = True
         Dim req As HttpWebRequest = DirectCast(HttpWebRequest.Create(site), HttpWebRequest)
         req.Method = "GET"
 
@@ -208,7 +206,7 @@ Public Class StackHttpClient
     ''' <summary>
     ''' 验证标志（非线程安全实现）
     ''' </summary>
-    Private Shared _overrideSmtpCertificateValidation As Boolean = False
+    Private Shared _overrideCertificateValidation As Boolean = False
 
     ''' <summary>
     ''' 回调锁
